@@ -4,15 +4,15 @@ Public Class Form1
 
         ' These checks use paths relative to the current directory, as do the list readers in
         ' CriaPastas and MoveArquivos. Icons are read from Application.StartupPath instead.
-        If My.Computer.FileSystem.FileExists("DS\Pastas_Livros.txt") = False Or My.Computer.FileSystem.FileExists("DS\Pastas_Manuais.txt") = False Or _
-           My.Computer.FileSystem.FileExists("DS\Pastas_Revistas.txt") = False Or My.Computer.FileSystem.FileExists("DS\Pastas_Softwares.txt") = False Then
+        If My.Computer.FileSystem.FileExists(".\DS\Pastas_Livros.txt") = False Or My.Computer.FileSystem.FileExists(".\DS\Pastas_Manuais.txt") = False Or _
+           My.Computer.FileSystem.FileExists(".\DS\Pastas_Revistas.txt") = False Or My.Computer.FileSystem.FileExists(".\DS\Pastas_Softwares.txt") = False Then
             MsgBox("Faltam arquivos necessários para a verificação" & vbCrLf & vbCrLf & "Por favor, baixe o pacote novamente.")
             Lsaida = True
         End If
 
         ' Skipped when the first check has already failed, so the user sees only one message.
-        If Not Lsaida And (My.Computer.FileSystem.FileExists("DS\Arquivos_Livros.txt") = False Or My.Computer.FileSystem.FileExists("DS\Arquivos_Manuais.txt") = False Or _
-           My.Computer.FileSystem.FileExists("DS\Arquivos_Revistas.txt") = False Or My.Computer.FileSystem.FileExists("DS\Arquivos_Softwares.txt") = False) Then
+        If Not Lsaida And (My.Computer.FileSystem.FileExists(".\DS\Arquivos_Livros.txt") = False Or My.Computer.FileSystem.FileExists(".\DS\Arquivos_Manuais.txt") = False Or _
+           My.Computer.FileSystem.FileExists(".\DS\Arquivos_Revistas.txt") = False Or My.Computer.FileSystem.FileExists(".\DS\Arquivos_Softwares.txt") = False) Then
             MsgBox("Faltam arquivos necessários para a verificação" & vbCrLf & vbCrLf & "Por favor, baixe o pacote novamente.")
             Lsaida = True
         End If
@@ -57,7 +57,7 @@ Public Class Form1
         Else
             Pasta = UCase(Trim(TxtPath.Text))
 
-            If Not Strings.Right(Pasta, 10) = "JALVAZA" Then
+            If Not Strings.Right(Pasta, 7) = "JALVAZA" Then
                 Pasta = Pasta & "\JALVAZA"
             End If
 
