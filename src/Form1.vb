@@ -2,17 +2,17 @@ Public Class Form1
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        ' These checks use paths relative to the current directory, as do the list readers in
-        ' CriaPastas and MoveArquivos. Icons are read from Application.StartupPath instead.
-        If My.Computer.FileSystem.FileExists(".\DS\Pastas_Livros.txt") = False Or My.Computer.FileSystem.FileExists(".\DS\Pastas_Manuais.txt") = False Or _
-           My.Computer.FileSystem.FileExists(".\DS\Pastas_Revistas.txt") = False Or My.Computer.FileSystem.FileExists(".\DS\Pastas_Softwares.txt") = False Then
+        ' These checks, like the list readers in CriaPastas and MoveArquivos and the icons, look in
+        ' the DS folder beside the program, whatever the current directory.
+        If My.Computer.FileSystem.FileExists(Application.StartupPath & "\DS\Pastas_Livros.txt") = False Or My.Computer.FileSystem.FileExists(Application.StartupPath & "\DS\Pastas_Manuais.txt") = False Or _
+           My.Computer.FileSystem.FileExists(Application.StartupPath & "\DS\Pastas_Revistas.txt") = False Or My.Computer.FileSystem.FileExists(Application.StartupPath & "\DS\Pastas_Softwares.txt") = False Then
             MsgBox("Faltam arquivos necessários para a verificação" & vbCrLf & vbCrLf & "Por favor, baixe o pacote novamente.")
             Lsaida = True
         End If
 
         ' Skipped when the first check has already failed, so the user sees only one message.
-        If Not Lsaida And (My.Computer.FileSystem.FileExists(".\DS\Arquivos_Livros.txt") = False Or My.Computer.FileSystem.FileExists(".\DS\Arquivos_Manuais.txt") = False Or _
-           My.Computer.FileSystem.FileExists(".\DS\Arquivos_Revistas.txt") = False Or My.Computer.FileSystem.FileExists(".\DS\Arquivos_Softwares.txt") = False) Then
+        If Not Lsaida And (My.Computer.FileSystem.FileExists(Application.StartupPath & "\DS\Arquivos_Livros.txt") = False Or My.Computer.FileSystem.FileExists(Application.StartupPath & "\DS\Arquivos_Manuais.txt") = False Or _
+           My.Computer.FileSystem.FileExists(Application.StartupPath & "\DS\Arquivos_Revistas.txt") = False Or My.Computer.FileSystem.FileExists(Application.StartupPath & "\DS\Arquivos_Softwares.txt") = False) Then
             MsgBox("Faltam arquivos necessários para a verificação" & vbCrLf & vbCrLf & "Por favor, baixe o pacote novamente.")
             Lsaida = True
         End If
@@ -448,10 +448,10 @@ Public Class Form1
         If My.Computer.FileSystem.DirectoryExists(Diretorio) Then SistemArq(Diretorio)
 
         arquivo = ""
-        If Local = "Livros" Then arquivo = "DS\Pastas_Livros.txt"
-        If Local = "Manuais" Then arquivo = "DS\Pastas_Manuais.txt"
-        If Local = "Revistas" Then arquivo = "DS\Pastas_Revistas.txt"
-        If Local = "Softwares" Then arquivo = "DS\Pastas_Softwares.txt"
+        If Local = "Livros" Then arquivo = origem + "Pastas_Livros.txt"
+        If Local = "Manuais" Then arquivo = origem + "Pastas_Manuais.txt"
+        If Local = "Revistas" Then arquivo = origem + "Pastas_Revistas.txt"
+        If Local = "Softwares" Then arquivo = origem + "Pastas_Softwares.txt"
 
         Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(arquivo)
             MyReader.TextFieldType = FileIO.FieldType.Delimited
@@ -546,10 +546,10 @@ Public Class Form1
         Print("--------------------------------------------------------------------------------")
 
         l = ""
-        If Local = "Livros" Then l = "DS\Arquivos_Livros.txt"
-        If Local = "Manuais" Then l = "DS\Arquivos_Manuais.txt"
-        If Local = "Revistas" Then l = "DS\Arquivos_Revistas.txt"
-        If Local = "Softwares" Then l = "DS\Arquivos_Softwares.txt"
+        If Local = "Livros" Then l = Application.StartupPath & "\DS\Arquivos_Livros.txt"
+        If Local = "Manuais" Then l = Application.StartupPath & "\DS\Arquivos_Manuais.txt"
+        If Local = "Revistas" Then l = Application.StartupPath & "\DS\Arquivos_Revistas.txt"
+        If Local = "Softwares" Then l = Application.StartupPath & "\DS\Arquivos_Softwares.txt"
 
         Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(l)
             MyReader.TextFieldType = FileIO.FieldType.Delimited
@@ -565,10 +565,10 @@ Public Class Form1
                     ' For "Informática\BR - Brasil\x.pdf", arquivo becomes "Informática\BR -
                     ' Brasil" and arq becomes "x.pdf".
                     r = InStrRev(currentField, "\")
+                    arq = Strings.Right(currentField, Len(currentField) - r)
                     ' Keeps Left from getting a count of -1 when the field has no backslash.
                     If r = 0 Then r = 1
                     arquivo = Strings.Left(currentField, r - 1)
-                    arq = Strings.Right(currentField, Len(currentField) - r)
 
                     ' The destination folder must already exist, so CriaPastas has to run first.
                     If My.Computer.FileSystem.FileExists(Temp + "\" + arq) Then
@@ -598,7 +598,9 @@ Public Class Form1
             If My.Computer.FileSystem.FileExists(Local + "\desktop.ini") Then
                 IO.File.SetAttributes(Local + "\desktop.ini", IO.FileAttributes.ReadOnly)
                 IO.File.SetAttributes(Local + "\desktop.ini", IO.FileAttributes.System)
-                IO.File.SetAttributes(Local + "\desktop.ini", IO.FileAttributes.Hidden)
+                ' The last call is what stays. ReadOnly is left off these two files, as MoveArquivosTemp
+                ' deletes them on a later run and Windows refuses to delete a read-only file.
+                IO.File.SetAttributes(Local + "\desktop.ini", IO.FileAttributes.System Or IO.FileAttributes.Hidden)
             End If
         End If
 

@@ -39,15 +39,14 @@ Public Class Form1Tests
         Assert.False(Lsaida)
         f.Close()
 
-        Dim aqui = Directory.GetCurrentDirectory()
-        Directory.SetCurrentDirectory(Path.GetTempPath())
+        Directory.Move(Application.StartupPath & "/DS", Application.StartupPath & "/DS.fora")
         Try
             Abre(True)
             Application.DoEvents() ' takes the quit message that Application.Exit posted
             Assert.True(Lsaida)
         Finally
             Lsaida = False
-            Directory.SetCurrentDirectory(aqui)
+            Directory.Move(Application.StartupPath & "/DS.fora", Application.StartupPath & "/DS")
         End Try
     End Sub
 
@@ -55,6 +54,7 @@ Public Class Form1Tests
     Public Sub ProcessarRebuildsTheTree()
         Dim listado = Linhas("DS/Arquivos_Livros.txt")(0).Replace("\", "/")
         Dim nome = Path.GetFileName(listado)
+        Dim naRaiz = Linhas("DS/Arquivos_Livros.txt").First(Function(c) Not c.Contains("\"))
         If Directory.Exists("/JTESTE") Then Directory.Delete("/JTESTE", True)
         Directory.CreateDirectory(Jalvaza & "/Livros/VELHOS/A/B")
         Directory.CreateDirectory(Jalvaza & "/Livros/OUTROS")
@@ -62,6 +62,7 @@ Public Class Form1Tests
         File.WriteAllText(Jalvaza & "/Livros/VELHOS/A/B/" & nome, "1")
         File.WriteAllText(Jalvaza & "/Livros/OUTROS/" & nome, "2")
         File.WriteAllText(Jalvaza & "/Livros/VELHOS/solto.txt", "")
+        File.WriteAllText(Jalvaza & "/Livros/VELHOS/" & naRaiz, "")
         File.WriteAllText(Jalvaza & "/Livros/VELHOS/desktop.ini", "")
         File.WriteAllText(Jalvaza & "/Tech/T1/tech.txt", "")
 
@@ -75,6 +76,7 @@ Public Class Form1Tests
             Next
         Next
         Assert.True(File.Exists(Jalvaza & "/Livros/" & listado))
+        Assert.True(File.Exists(Jalvaza & "/Livros/" & naRaiz))
         Assert.False(Directory.Exists(Jalvaza & "/Tech"))
         Assert.True(File.Exists(Jalvaza & "/DataTemp/solto.txt"))
         For Each pasta In {Jalvaza, Jalvaza & "/Livros"}
