@@ -52,9 +52,10 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ProcessarRebuildsTheTree()
-        Dim listado = Linhas("DS/Arquivos_Livros.txt")(0).Replace("\", "/")
+        Dim listados = Linhas("DS/Arquivos_Livros.txt")
+        Dim listado = listados(0).Replace("\", "/")
         Dim nome = Path.GetFileName(listado)
-        Dim naRaiz = Linhas("DS/Arquivos_Livros.txt").First(Function(c) Not c.Contains("\"))
+        Dim naRaiz = listados.First(Function(c) Not c.Contains("\"))
         If Directory.Exists("/JTESTE") Then Directory.Delete("/JTESTE", True)
         Directory.CreateDirectory(Jalvaza & "/Livros/VELHOS/A/B")
         Directory.CreateDirectory(Jalvaza & "/Livros/OUTROS")
