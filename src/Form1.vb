@@ -640,7 +640,7 @@ Public Class Form1
     ''' <summary>
     ''' Only fills TxtPath; processing still starts from Btn_Inicio.
     ''' </summary>
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Btn_Pasta.Click
+    Private Sub Btn_Pasta_Click(sender As Object, e As EventArgs) Handles Btn_Pasta.Click
 
         FBD1.Description = "Selecione o local onde se encontra a pasta Jalvaza do seu torrent"
         FBD1.RootFolder = System.Environment.SpecialFolder.MyComputer
