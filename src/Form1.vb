@@ -84,8 +84,6 @@ Public Class Form1
         Dim Revistas As String
         Dim Softwares As String
         Dim Tech As String
-        Dim origem As String
-        Dim irse As Integer
         Dim e As Exception
 
         ' Temp is shared by all categories, so files parked by one category can be placed by a
@@ -106,9 +104,6 @@ Public Class Form1
         If My.Computer.FileSystem.DirectoryExists(Temp) = False Then
             My.Computer.FileSystem.CreateDirectory(Temp)
         End If
-
-        irse = 0
-        origem = Application.StartupPath & "\DS\"
 
         ' CopyFile does not overwrite, so on a second run, where the files already exist, the copy
         ' lands in the empty Catch.
