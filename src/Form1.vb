@@ -354,7 +354,7 @@ Public Class Form1
         For i = 1 To UBound(aGeral)
             arq = My.Computer.FileSystem.GetFiles(aGeral(i))
             For Each arquivo In arq
-                w = My.Computer.FileSystem.GetFileInfo(arquivo.ToString).Name
+                w = My.Computer.FileSystem.GetFileInfo(arquivo).Name
                 ' Icon files are deleted rather than parked, because CriaPastas copies fresh ones
                 ' into the new folders.
                 If w = "desktop.ini" Or w = "favicon.ico" Then
@@ -410,7 +410,7 @@ Public Class Form1
     ''' </summary>
     Sub CriaPastas(Diretorio, Local)
         Dim arquivo As String
-        Dim origem As Object = Application.StartupPath & "\DS\"
+        Dim origem As String = Application.StartupPath & "\DS\"
         Dim w, r
         Dim e As Exception
 
