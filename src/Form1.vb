@@ -221,7 +221,7 @@ Public Class Form1
         cArquivos(0) = 0
         dArquivos(0) = 0
         eArquivos(0) = 0
-        eArquivos(0) = 0
+        fArquivos(0) = 0
 
         If Not My.Computer.FileSystem.DirectoryExists(Diretorio) Then
         Else
